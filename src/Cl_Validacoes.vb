@@ -1,0 +1,3 @@
+Public Class Cl_Validacoes
+
+End Class
