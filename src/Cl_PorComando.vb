@@ -136,7 +136,7 @@ Public Class Cl_PorComando
             iEnvio = 0
         End If
 
-        If sErroFunc > "" Then sMsgEnvio = "Erro: " & sFuncNomeFic & "  " & sErroFunc
+        If sErroFunc > "" Then sMsgEnvio = "Erro: " & sFuncConteudoFich & "  " & sErroFunc
         If sErroHeader > "" Then sMsgEnvio = "Erro: " & sFuncNomeFic & "  " & sErroHeader
 
         If iEnvio = 0 Then

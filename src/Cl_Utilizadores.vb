@@ -21,7 +21,7 @@ Public Class Cl_Utilizadores
             Dba = New AcessoDados With {
                 .ConectionString = mySession.ConnectionString.ToString
             }
-            sSql = "DELETE FROM velvovo_EDIF_Utilizadores WHERE (CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
+            sSql = "DELETE FROM isi_EDIF_Utilizadores WHERE (CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
             bRet = Dba.ExecutaSql(sSql)
 
         Catch ex As Exception
@@ -43,10 +43,10 @@ Public Class Cl_Utilizadores
         Dim dt As DataTable
 
         Try
-            sSql = "DELETE FROM velvovo_EDIF_Utilizadores WHERE (CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
+            sSql = "DELETE FROM isi_EDIF_Utilizadores WHERE (CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
             bRet = Dba.ExecutaSql(sSql)
 
-            sSql = "SELECT  CodUtil, Nome, Password,Nivel,Forn_Autoriz FROM   velvovo_EDIF_Utilizadores WHERE  (CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
+            sSql = "SELECT  CodUtil, Nome, Password,Nivel,Forn_Autoriz FROM   isi_EDIF_Utilizadores WHERE  (CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
             dt = Dba.DataTable_Get(sSql)
             If dt.Rows.Count = 0 Then
                 Dim dr As DataRow = dt.NewRow
@@ -82,7 +82,7 @@ Public Class Cl_Utilizadores
         sSql += " u.Nome, "
         sSql += " u.Password, "
         sSql += " u.Nivel,u.Forn_Autoriz "
-        sSql += " From velvovo_EDIF_Utilizadores as u "
+        sSql += " From isi_EDIF_Utilizadores as u "
         sSql += " WHERE  (u.CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
         Dim Dba As New AcessoDados With
                 {.ConectionString = mySession.ConnectionString.ToString}
@@ -103,7 +103,7 @@ Public Class Cl_Utilizadores
         Dim dt As New DataTable
         Dim sSql As String = String.Empty
 
-        sSql = "SELECT CodUtil AS Código, Nome FROM velvovo_EDIF_Utilizadores "
+        sSql = "SELECT CodUtil AS Código, Nome FROM isi_EDIF_Utilizadores "
 
         Try
             Dim Dba As New AcessoDados With {
@@ -129,7 +129,7 @@ Public Class Cl_Utilizadores
         sSql = "SELECT CodUtil as Codigo, "
         sSql += " Nome, "
         sSql += " Password "
-        sSql += " From  velvovo_EDIF_Utilizadores "
+        sSql += " From  isi_EDIF_Utilizadores "
         sSql += " WHERE  (CodUtil = N'" & Replace(sCodigo, "'", "''") & "')"
         Try
             Dim Dba As New AcessoDados With
@@ -164,7 +164,7 @@ Public Class Cl_Utilizadores
         sSql += " u.Nome, "
         sSql += "u.Password, "
         sSql += " u.Nivel"
-        sSql += " From velvovo_EDIF_Utilizadores as u "
+        sSql += " From isi_EDIF_Utilizadores as u "
         sSql += " WHERE        (u.CodUtil = N'" & Replace(sUser, "'", "''") & "')"
         Try
             Dim Dba As New AcessoDados With
@@ -199,7 +199,7 @@ Public Class Cl_Utilizadores
         Dim sSql As String = String.Empty
 
         sSql = "SELECT  * "
-        sSql += " From  velvovo_EDIF_Utilizadores "
+        sSql += " From  isi_EDIF_Utilizadores "
         sSql += " WHERe  (CodUtil = N'" & Replace(sCodigo, "'", "''") & "')"
 
         Try

@@ -294,7 +294,7 @@ Public Class FrmConsultar
         Dim sDPr As String = Format(dtp_PrData.Value, "yyyy-MM-dd")
         Dim sDUl As String = Format(dtp_UltData.Value, "yyyy-MM-dd")
 
-        mydt = oDados.LerConsultaENF(Tb_For_Ini.Text, Tb_For_Fim.Text, sDPr, sDUl)
+        mydt = oDados.LerENFS(Tb_For_Ini.Text, Tb_For_Fim.Text, sDPr, sDUl)
 
         If mydt.Rows.Count > 0 Then
 
