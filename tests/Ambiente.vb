@@ -81,6 +81,18 @@ Public Class Ambiente
         f.DialogResult = If(oBotoes IsNot Nothing AndAlso oBotoes.GetValue(f) = MessageBoxButtons.YesNo, DialogResult.Yes, DialogResult.OK)
     End Sub
 
+    ''' <summary>
+    ''' Chooses the row of a pick list whose Código is sCodigo and presses Enter on it.
+    ''' </summary>
+    Public Shared Function Escolher(ByVal sCodigo As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim oGrelha = f.Controls.OfType(Of Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl)().First()
+                   Dim oRegistos = oGrelha.Table.Records
+                   Enumerable.Range(0, oRegistos.Count).Select(Function(i) oRegistos(i)).First(Function(r) r.GetValue("Código") = sCodigo).SetCurrent()
+                   GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oGrelha, {New KeyEventArgs(Keys.Enter)})
+               End Sub
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         oServidor.Kill()
         oServidor.WaitForExit()
