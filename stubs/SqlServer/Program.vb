@@ -13,7 +13,7 @@ Module Program
             Using c As New SqliteConnection("Data Source=" & dbPath), cmd = c.CreateCommand()
                 c.Open()
                 cmd.CommandText = "PRAGMA journal_mode = WAL;"
-                If isNew Then cmd.CommandText &= File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "seed.sql"))
+                If isNew Then cmd.CommandText &= Session.Rewrite(File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "seed.sql")))
                 cmd.ExecuteNonQuery()
             End Using
         Catch When isNew

@@ -281,6 +281,7 @@ Partial Public Class Session
     Private Shared ReadOnly TSql As New Regex(
         "(?<![\w\[.])CONVERT\s*\(\s*DATETIME\s*,\s*N?'(?<y>\d{4})[-./](?<m>\d{1,2})[-./](?<d>\d{1,2})(?:[ T]+(?<t>\d{1,2}:\d{2}(?::\d{2})?))?[^']*'\s*(?:,\s*\d+\s*)?\)" &
         "|(?<lit>'(?:[^']|'')*')" &                    ' literals stay as they are
+        "|(?<![\w\[])\[?n?varchar\]?\s*\(\s*(?<len>\d+|max)\s*\)" & ' text compares case-insensitively
         "|(?<![\w\]])N(?=')" &                           ' N'...'
         "|(?<![\w.\]])(?:\[dbo\]|dbo)\." &               ' [dbo]. prefixes
         "|(?<max>\(\s*max\s*\))" &                      ' (max) sizes
@@ -299,6 +300,7 @@ Partial Public Class Session
                                          Return d.ToString("\'yyyy-MM-dd HH:mm:ss\'", CultureInfo.InvariantCulture)
                                      End If
                                      If m.Groups("lit").Success Then Return m.Value
+                                     If m.Groups("len").Success Then Return "nvarchar(" & If(IsNumeric(m.Groups("len").Value), m.Groups("len").Value, "2147483647") & ") COLLATE NOCASE"
                                      If m.Groups("max").Success Then Return "(2147483647)"
                                      If m.Groups("fn").Success Then Return m.Groups("fn").Value
                                      Return ""

@@ -1,7 +1,8 @@
--- Seed of the database behind the stand-in for Microsoft SQL Server (plain SQLite SQL).
--- The ERP's tables with a few rows, and the EDI tables at catalogue version 2, declared as
+-- Seed of the database behind the stand-in for Microsoft SQL Server (SQLite SQL, put through the T-SQL rewrite).
+-- The tables of the ERP with a few rows, and the EDI tables at catalogue version 2, declared as
 -- cl_DataBaseUpdate.CriarTabelas declares them once the stand-in has rewritten the T-SQL:
--- nvarchar(max) becomes nvarchar(2147483647). Dates are text 'yyyy-MM-dd HH:mm:ss'.
+-- nvarchar(max) becomes nvarchar(2147483647), and text compares case-insensitively (COLLATE NOCASE).
+-- Dates are text in the form yyyy-MM-dd HH:mm:ss. Comments here hold no quote, which the rewrite would take as a literal.
 
 CREATE TABLE Fornec (Codigo nvarchar(15) NOT NULL PRIMARY KEY, Nome nvarchar(100), INACTIVO int NOT NULL DEFAULT 0);
 INSERT INTO Fornec VALUES

@@ -152,9 +152,19 @@ Namespace Syncfusion.Windows.Forms.Grid.Grouping
             MyBase.OnCellFormatting(e)
         End Sub
 
-        ''' <summary>With the filter bar, the header text is drawn in the part above the filter box.</summary>
+        ''' <summary>With the filter bar, the header text is drawn in the part above the filter box; a record's
+        ''' text with an ampersand is drawn as it is, not as a mnemonic.</summary>
         Protected Overrides Sub OnCellPainting(e As DataGridViewCellPaintingEventArgs)
             MyBase.OnCellPainting(e)
+            If Not e.Handled AndAlso e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso TypeOf e.FormattedValue Is String AndAlso CStr(e.FormattedValue).Contains("&") Then
+                e.Paint(e.ClipBounds, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground)
+                Dim sel = (e.State And DataGridViewElementStates.Selected) <> 0, a = e.CellStyle.Alignment.ToString()
+                TextRenderer.DrawText(e.Graphics, CStr(e.FormattedValue), e.CellStyle.Font, Rectangle.Inflate(e.CellBounds, -2, 0),
+                                      If(sel, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor), TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or TextFormatFlags.NoPrefix Or
+                                      If(a.EndsWith("Right"), TextFormatFlags.Right, If(a.EndsWith("Center"), TextFormatFlags.HorizontalCenter, TextFormatFlags.Left)))
+                e.Handled = True
+                Return
+            End If
             If e.Handled OrElse e.RowIndex <> -1 OrElse e.ColumnIndex < 0 OrElse Not Boxes.ContainsKey(Columns(e.ColumnIndex).Name) Then Return
             If Not Boxes(Columns(e.ColumnIndex).Name).Visible Then Return
             e.PaintBackground(e.ClipBounds, False)
