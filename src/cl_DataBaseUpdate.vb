@@ -7,9 +7,10 @@ Imports Geral
 Public Class cl_DataBaseUpdate
 
     ''' <summary>
-    ''' Reads the stored version. Version 0 creates every table. Versions 1 and 2 run only their own
-    ''' compatibility step. After that, the version is set to iNovaVersao. Any other stored version
-    ''' changes nothing. The function returns True whatever the steps did.
+    ''' Reads the stored version. Version 0 creates every table. Version 1 runs its own compatibility
+    ''' step and that of version 2; version 2 runs its own. When every statement of the steps
+    ''' succeeded, the version is set to iNovaVersao. Any other stored version changes nothing. The
+    ''' function returns True whatever the steps did.
     ''' </summary>
     Public Function dbUpdate(ByVal iNovaVersao As Integer) As Boolean
         'Função responsavel por retornar a versão da BD e comparar com a Nova Versão do Catalogo
@@ -18,6 +19,7 @@ Public Class cl_DataBaseUpdate
         Dim oDs As DataTable
         Dim oAceDs As AcessoDados
         Dim M As Integer
+        Dim bOk As Boolean
 
         sSql = "SELECT VersaoCatalogo FROM  isi_Sistema " & _
                 "WHERE  (Numero = " & 82 & ")"
@@ -38,21 +40,21 @@ Public Class cl_DataBaseUpdate
             ' step follows it.
             Case 0
                 'Criar 
-                CriarTabelas()
+                bOk = CriarTabelas()
 
-                ' If the step above throws, this line is not reached and the old version stays for
-                ' the next run.
-                Updatecatalogo(iNovaVersao)
+                ' If a statement of the step fails, the old version stays for the next run.
+                If bOk Then Updatecatalogo(iNovaVersao)
 
             Case 1
-                Compatibiliza_01()
+                bOk = Compatibiliza_01()
+                bOk = Compatibiliza_02() And bOk
 
-                Updatecatalogo(iNovaVersao)
+                If bOk Then Updatecatalogo(iNovaVersao)
 
             Case 2
-                Compatibiliza_02()
+                bOk = Compatibiliza_02()
 
-                Updatecatalogo(iNovaVersao)
+                If bOk Then Updatecatalogo(iNovaVersao)
 
         End Select
 
@@ -94,6 +96,7 @@ Public Class cl_DataBaseUpdate
 
         Catch ex As Exception
             MsgBox(ex.Message.ToString)
+            FileClose(1)
             BStatus = False
         End Try
 
@@ -123,31 +126,36 @@ Public Class cl_DataBaseUpdate
 
     ''' <summary>
     ''' Upgrades version 1: the Acesso column is removed and Forn_Autoriz is added. Acesso values
-    ''' are not carried across, and every existing user starts with Forn_Autoriz null.
+    ''' are not carried across, and every existing user starts with Forn_Autoriz null. Returns
+    ''' False when a statement failed.
     ''' </summary>
-    Public Sub Compatibiliza_01()
+    Public Function Compatibiliza_01() As Boolean
 
         Dim sSql As String = String.Empty
+        Dim bOk As Boolean = True
         Dim oADO As New Geral.AcessoDados
         oADO.ConectionString = mySession.ConnectionString.ToString()
 
         sSql = "ALTER TABLE  isi_EDIF_Utilizadores "
         sSql = sSql & " Drop Column Acesso"
-        oADO.ExecutaSql(sSql)
+        bOk = oADO.ExecutaSql(sSql) And bOk
 
         sSql = "ALTER TABLE  isi_EDIF_Utilizadores ADD"
         sSql = sSql & " Forn_Autoriz nvarchar(100) null"
-        oADO.ExecutaSql(sSql)
+        bOk = oADO.ExecutaSql(sSql) And bOk
 
-    End Sub
+        Return bOk
+    End Function
 
     ''' <summary>
-    ''' Upgrades version 2 by adding the ENF header and line tables. The definitions match those in
-    ''' CriarTabelas, so both paths end with the same schema.
+    ''' Upgrades version 2, and version 1 after its own step, by adding the ENF header and line
+    ''' tables. The definitions match those in CriarTabelas, so both paths end with the same schema.
+    ''' Returns False when a statement failed.
     ''' </summary>
-    Public Sub Compatibiliza_02()
+    Public Function Compatibiliza_02() As Boolean
 
         Dim sSql As String = String.Empty
+        Dim bOk As Boolean = True
         Dim oADO As New Geral.AcessoDados
         oADO.ConectionString = mySession.ConnectionString.ToString()
 
@@ -165,7 +173,7 @@ Public Class cl_DataBaseUpdate
         sSql = sSql & " [ANO] ASC"
         sSql = sSql & " )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]"
         sSql = sSql & " ) ON [PRIMARY]"
-        oADO.ExecutaSql(sSql)
+        bOk = oADO.ExecutaSql(sSql) And bOk
 
         '--- Edifact - > Nova Tabela Linha ENF
         sSql = "CREATE Table [dbo].[isi_EDIF_ENF_Lin]("
@@ -182,17 +190,19 @@ Public Class cl_DataBaseUpdate
         sSql = sSql & " [NumLinha] ASC"
         sSql = sSql & " )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]"
         sSql = sSql & " ) ON [PRIMARY]"
-        oADO.ExecutaSql(sSql)
+        bOk = oADO.ExecutaSql(sSql) And bOk
 
-    End Sub
+        Return bOk
+    End Function
 
     ''' <summary>
     ''' Full schema for a database at version 0, including the columns and tables that the later
-    ''' upgrades add.
+    ''' upgrades add. Returns False when a statement failed.
     ''' </summary>
-    Public Sub CriarTabelas()
+    Public Function CriarTabelas() As Boolean
 
         Dim sSql As String = String.Empty
+        Dim bOk As Boolean = True
         Dim oADO As New Geral.AcessoDados
         oADO.ConectionString = mySession.ConnectionString.ToString()
 
@@ -205,7 +215,7 @@ Public Class cl_DataBaseUpdate
         sSql = sSql & "  [CodUtil] Asc"
         sSql = sSql & " )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]"
         sSql = sSql & " ) ON [PRIMARY]"
-        oADO.ExecutaSql(sSql)
+        bOk = oADO.ExecutaSql(sSql) And bOk
 
         '--- Definição Fornecedores Edifact
         sSql = "CREATE Table [dbo].[isi_EDIF_Forn]("
@@ -216,7 +226,7 @@ Public Class cl_DataBaseUpdate
         sSql = sSql & " [CodFornec] Asc"
         sSql = sSql & " )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]"
         sSql = sSql & " ) ON [PRIMARY]"
-        oADO.ExecutaSql(sSql)
+        bOk = oADO.ExecutaSql(sSql) And bOk
 
         '--- Tabela Configuração
         sSql = " CREATE Table [dbo].[isi_EDIF_Config]("
@@ -230,7 +240,7 @@ Public Class cl_DataBaseUpdate
         sSql = sSql & " [Numero] Asc"
         sSql = sSql & " )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]"
         sSql = sSql & " ) ON [PRIMARY] TEXTIMAGE_ON [PRIMARY]"
-        oADO.ExecutaSql(sSql)
+        bOk = oADO.ExecutaSql(sSql) And bOk
 
         '--- Edifact - > Nova Tabela Cabeçalho ENF
         sSql = "CREATE Table [dbo].[isi_EDIF_ENF_Cab]("
@@ -245,7 +255,7 @@ Public Class cl_DataBaseUpdate
         sSql = sSql & " [ANO] ASC"
         sSql = sSql & " )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]"
         sSql = sSql & " ) ON [PRIMARY]"
-        oADO.ExecutaSql(sSql)
+        bOk = oADO.ExecutaSql(sSql) And bOk
 
         '--- Edifact - > Nova Tabela Linha ENF
         sSql = "CREATE Table [dbo].[isi_EDIF_ENF_Lin]("
@@ -260,8 +270,9 @@ Public Class cl_DataBaseUpdate
         sSql = sSql & " [NumLinha] ASC"
         sSql = sSql & " )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]"
         sSql = sSql & " ) ON [PRIMARY]"
-        oADO.ExecutaSql(sSql)
+        bOk = oADO.ExecutaSql(sSql) And bOk
 
-    End Sub
+        Return bOk
+    End Function
 
 End Class

@@ -1,5 +1,6 @@
 ''' <summary>
-''' Job 3, the catalogue update: each stored version runs its own step, then version 3 is written.
+''' Job 3, the catalogue update: each stored version runs its steps, then version 3 is written when
+''' they all succeeded.
 ''' </summary>
 Public Class CatalogoTests
     Implements IDisposable
@@ -23,13 +24,17 @@ Public Class CatalogoTests
     End Sub
 
     <Fact>
-    Public Sub Versao_0_cria_todas_as_tabelas()
+    Public Sub Versao_0_cria_todas_as_tabelas_e_fica_em_0_se_uma_falha()
         Ambiente.Entrar("ADMIN", "admin")
         Dim oDados As New Geral.AcessoDados With {.ConectionString = mySession.ConnectionString}
+        ' The tables are there, so each CREATE fails and the version is not written.
+        oDados.ExecutaSql("UPDATE isi_Sistema SET VersaoCatalogo = 0 WHERE Numero = 82")
+        Call New cl_DataBaseUpdate().dbUpdate(3)
+        Assert.Equal(0, Versao())
+
         For Each sTabela As String In {"isi_EDIF_Utilizadores", "isi_EDIF_Forn", "isi_EDIF_Config", "isi_EDIF_ENF_Cab", "isi_EDIF_ENF_Lin"}
             Assert.True(oDados.ExecutaSql("DROP TABLE " & sTabela))
         Next
-        oDados.ExecutaSql("UPDATE isi_Sistema SET VersaoCatalogo = 0 WHERE Numero = 82")
 
         Assert.True(New cl_DataBaseUpdate().dbUpdate(3))
         Assert.Equal(3, Versao())
@@ -41,16 +46,20 @@ Public Class CatalogoTests
     End Sub
 
     <Fact>
-    Public Sub Versao_1_troca_Acesso_por_Forn_Autoriz_e_outra_versao_nao_muda_nada()
+    Public Sub Versao_1_troca_Acesso_por_Forn_Autoriz_cria_as_tabelas_ENF_e_outra_versao_nao_muda_nada()
         Ambiente.Entrar("ADMIN", "admin")
         Dim oDados As New Geral.AcessoDados With {.ConectionString = mySession.ConnectionString}
         oDados.ExecutaSql("ALTER TABLE isi_EDIF_Utilizadores DROP COLUMN Forn_Autoriz")
         oDados.ExecutaSql("ALTER TABLE isi_EDIF_Utilizadores ADD Acesso nvarchar(10) NULL")
+        oDados.ExecutaSql("DROP TABLE isi_EDIF_ENF_Cab")
+        oDados.ExecutaSql("DROP TABLE isi_EDIF_ENF_Lin")
         oDados.ExecutaSql("UPDATE isi_Sistema SET VersaoCatalogo = 1 WHERE Numero = 82")
 
         Call New cl_DataBaseUpdate().dbUpdate(3)
         Assert.Equal(3, Versao())
         Assert.Equal("CodUtil,Nome,Password,Nivel,Forn_Autoriz", Colunas("isi_EDIF_Utilizadores"))
+        Assert.Contains("Env_Msg", Colunas("isi_EDIF_ENF_Cab"))
+        Assert.Contains("NumLinha", Colunas("isi_EDIF_ENF_Lin"))
 
         oDados.ExecutaSql("UPDATE isi_Sistema SET VersaoCatalogo = 7 WHERE Numero = 82")
         Call New cl_DataBaseUpdate().dbUpdate(3)
