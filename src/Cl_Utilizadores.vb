@@ -32,7 +32,7 @@ Public Class Cl_Utilizadores
 
     ''' <summary>
     ''' Grava utilizador
-    ''' Apaga o registo existente e insere os dados recebidos
+    ''' Altera o registo existente, ou insere um novo, com os dados recebidos
     ''' </summary>
     Public Function Escrever(ByVal dtIn As DataTable, ByVal sCodigo As String) As Boolean
 
@@ -43,23 +43,19 @@ Public Class Cl_Utilizadores
         Dim dt As DataTable
 
         Try
-            sSql = "DELETE FROM isi_EDIF_Utilizadores WHERE (CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
-            bRet = Dba.ExecutaSql(sSql)
-
             sSql = "SELECT  CodUtil, Nome, Password,Nivel,Forn_Autoriz FROM   isi_EDIF_Utilizadores WHERE  (CodUtil = '" & Replace(sCodigo, "'", "''") & "')"
             dt = Dba.DataTable_Get(sSql)
-            If dt.Rows.Count = 0 Then
-                Dim dr As DataRow = dt.NewRow
-                dr.Item("CodUtil") = dtIn.Rows(0).Item("CodUtil")
-                dr.Item("Nome") = dtIn.Rows(0).Item("Nome")
-                Dim base As Geral.Base = New Geral.Base
-                dr.Item("Password") = base.Encripta(dtIn.Rows(0).Item("Password"))
-                dr.Item("Nivel") = dtIn.Rows(0).Item("Nivel")
-                dr.Item("Forn_Autoriz") = dtIn.Rows(0).Item("Forn_Autoriz")
-                base = Nothing
-                dt.Rows.Add(dr)
-                bRet = Dba.DataTable_Set(dt, sSql)
-            End If
+            ' The record is changed in place, in one statement, so a failed write leaves it as it was.
+            Dim dr As DataRow = If(dt.Rows.Count = 0, dt.NewRow, dt.Rows(0))
+            dr.Item("CodUtil") = dtIn.Rows(0).Item("CodUtil")
+            dr.Item("Nome") = dtIn.Rows(0).Item("Nome")
+            Dim base As Geral.Base = New Geral.Base
+            dr.Item("Password") = base.Encripta(dtIn.Rows(0).Item("Password"))
+            dr.Item("Nivel") = dtIn.Rows(0).Item("Nivel")
+            dr.Item("Forn_Autoriz") = dtIn.Rows(0).Item("Forn_Autoriz")
+            base = Nothing
+            If dt.Rows.Count = 0 Then dt.Rows.Add(dr)
+            bRet = Dba.DataTable_Set(dt, sSql)
 
         Catch ex As Exception
             bRet = False

@@ -122,11 +122,12 @@ Public Class FrmUtilizadores
     End Sub
 
     Private Sub Bt_Conf_Click(sender As System.Object, e As System.EventArgs) Handles Bt_Conf.Click
-        If tb_nome.Text = "" Or tb_password.Text = "" Then
+        If Trim(Tb_codigo.Text) = "" Or tb_nome.Text = "" Or tb_password.Text = "" Then
             MsgBox("Impossível a gravação!" & vbNewLine & "Faltam campo(s) obrigatório(s).", MsgBoxStyle.Information, "EDI Fornecedores")
             Exit Sub
         End If
 
+        Dim bGravou As Boolean = False
 
         Try
             Dim myRow As DataRow
@@ -149,11 +150,18 @@ Public Class FrmUtilizadores
             End If
 
             somethingWrong = New Cl_Utilizadores
-            somethingWrong.Escrever(dtUtil, Me.Tb_codigo.Text)
+            bGravou = somethingWrong.Escrever(dtUtil, Me.Tb_codigo.Text)
 
         Catch ex As Exception
 
         End Try
+
+        ' The fields stay as typed and the table as read, so that Confirmar can be pressed again.
+        If Not bGravou Then
+            If dtUtil IsNot Nothing Then dtUtil.RejectChanges()
+            MsgBox("Impossível a gravação!", MsgBoxStyle.Critical, "EDI Fornecedores")
+            Exit Sub
+        End If
 
         LimpaForm()
         Me.Tb_codigo.Select()

@@ -57,7 +57,7 @@ Public Class UtilizadoresTests
     End Sub
 
     <Fact>
-    Public Sub Nome_ou_password_vazios_sao_recusados()
+    Public Sub Codigo_nome_ou_password_vazios_sao_recusados()
         Dim sMensagem As String = "Impossível a gravação!" & vbNewLine & "Faltam campo(s) obrigatório(s)."
         Ler("MARIA")
         oForm.tb_password.Text = "segredo"
@@ -65,7 +65,26 @@ Public Class UtilizadoresTests
         oForm.tb_nome.Text = "Maria"
         oForm.tb_password.Text = ""
         Assert.Equal({sMensagem}, Ambiente.Janelas(Sub() oForm.Bt_Conf.PerformClick(), AddressOf Ambiente.Aceitar))
+        oForm.tb_password.Text = "segredo"
+        oForm.Tb_codigo.Text = ""
+        Assert.Equal({sMensagem}, Ambiente.Janelas(Sub() oForm.Bt_Conf.PerformClick(), AddressOf Ambiente.Aceitar))
         Assert.Equal(0, Guardado("MARIA").Rows.Count)
+        Assert.Equal(0, Guardado("").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Gravacao_que_falha_avisa_e_nao_perde_o_utilizador()
+        Assert.False(New Cl_Utilizadores().Escrever(New DataTable, "ADMIN"))
+        Assert.Equal("Administrador", Guardado("ADMIN").Rows(0)("Nome"))
+
+        Ler("RUI")
+        oForm.tb_nome.Text = "Rui"
+        oForm.tb_password.Text = "rui"
+        ' The database can no longer be reached.
+        mySession.ConnectionString = "Data Source=127.0.0.1,1;Connect Timeout=2"
+        Assert.Equal({"Impossível a gravação!"}, Ambiente.Janelas(Sub() oForm.Bt_Conf.PerformClick(), AddressOf Ambiente.Aceitar))
+        Assert.Equal("RUI", oForm.Tb_codigo.Text)
+        Assert.Equal("Rui", oForm.tb_nome.Text)
     End Sub
 
     <Fact>
