@@ -91,9 +91,11 @@ Public Class FrmConfig
     End Sub
 
     ''' <summary>
-    ''' Any exception while saving is discarded, and the form closes afterwards either way.
+    ''' The form closes once the row is saved. When the save fails, the message says so and the form
+    ''' stays open with the fields as typed.
     ''' </summary>
     Private Sub Bt_Conf_Click(sender As Object, e As EventArgs) Handles Bt_Conf.Click
+        Dim bGravou As Boolean = False
         Try
             If rsMode = RsTipo.NewRecord Then
                 Dim NovaLinha As DataRow = mydt.NewRow
@@ -124,9 +126,14 @@ Public Class FrmConfig
                 mydt.Rows(0).Item("FTP_LocalDir_ENF") = Tb_Local_ENF.Text.ToString
                 mydt.Rows(0).Item("FTP_LocalDir_CENF") = Tb_Local_CENF.Text.ToString
             End If
-            oDados.EscreverConfig_FTP(mydt, 1)
+            bGravou = oDados.EscreverConfig_FTP(mydt, 1)
         Catch ex As Exception
         End Try
+        If Not bGravou Then
+            mydt.RejectChanges()
+            MsgBox("Impossível a gravação!", MsgBoxStyle.Critical, "EDI Fornecedores")
+            Exit Sub
+        End If
         bt_sair_Click(sender, e)
 
     End Sub
@@ -148,6 +155,7 @@ Public Class FrmConfig
             sqlconFornecedores.Open()
             sqldaFornecedores = New SqlClient.SqlDataAdapter(sqlcomFornecedores)
             sqldaFornecedores.Fill(ds)
+            sqlconFornecedores.Close()
             ' The result is the first column of the first row, returned untyped.
             Return ds.Rows(0).Item(0)
 

@@ -270,6 +270,7 @@ Module RotinasComuns
             sConexao.Open()
             sdaoAdaptador = New SqlDataAdapter(sdaoComando)
             sdaoAdaptador.Fill(dt)
+            sConexao.Close()
             DesencriptaPass = dt.Rows(0).Item(0)
 
         Catch ex As Exception

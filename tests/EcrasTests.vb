@@ -28,8 +28,13 @@ Public Class EcrasTests
         Assert.Equal(1, dt.Rows.Count)
         Assert.NotEqual("segredo", dt.Rows(0)("FTP_Pass"))
 
+        ' With one connection in the pool, reading the password must give it back.
+        Dim sLigacao As String = mySession.ConnectionString
+        mySession.ConnectionString &= ";Max Pool Size=1;Connect Timeout=2"
         oConfig = New FrmConfig
         oConfig.Show()
+        Assert.Equal(1, oAmbiente.Consulta("SELECT Numero FROM isi_EDIF_Config").Rows.Count)
+        mySession.ConnectionString = sLigacao
         Assert.Equal("segredo", oConfig.Tb_Pass.Text)
         Assert.Equal("2222", oConfig.Tb_Porta.Text)
         Assert.Equal("/srv/edi/ENF/", oConfig.Tb_Remote_ENF.Text)
@@ -42,6 +47,21 @@ Public Class EcrasTests
         Assert.Equal("segredo", oConfig.Tb_Pass.Text)
         oConfig.Close()
         Assert.Equal(1, oAmbiente.Consulta("SELECT Numero FROM isi_EDIF_Config").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Config_recusada_pela_base_de_dados_avisa_e_fica_aberta()
+        Dim oPrimeira As New FrmConfig, oSegunda As New FrmConfig
+        oPrimeira.Show()
+        oSegunda.Show()
+        oSegunda.Tb_Host.Text = "segunda"
+        oSegunda.Bt_Conf.PerformClick()
+        oPrimeira.Tb_Host.Text = "primeira"
+        Assert.Equal({"Impossível a gravação!"}, Ambiente.Janelas(Sub() oPrimeira.Bt_Conf.PerformClick(), AddressOf Ambiente.Aceitar))
+        Assert.False(oPrimeira.IsDisposed)
+        Assert.Equal("primeira", oPrimeira.Tb_Host.Text)
+        Assert.Equal("segunda", oAmbiente.Consulta("SELECT FTP_Host FROM isi_EDIF_Config").Rows(0)(0))
+        oPrimeira.Close()
     End Sub
 
     <Fact>
