@@ -159,8 +159,8 @@ Public Class Cl_PorComando
     End Sub
 
     ''' <summary>
-    ''' Only SFTP uploads. An empty host, FTP, or any other protocol value returns with sErro
-    ''' unchanged.
+    ''' Only SFTP uploads. An empty host, FTP, or any other protocol value adds its error to sErro,
+    ''' so that the document is not recorded as sent.
     ''' </summary>
     Public Sub EnviaFTP(ByVal sFichFinal As String, ByVal sNomeFich As String, ByVal sControlo As String, ByVal sFTP_Host As String,
                         ByVal sFTP_Protocolo As String, ByVal sFTP_Porta As String, ByVal sFTP_User As String, ByVal sFTP_Pass As String, ByVal sFTP_RemoteDirENF As String,
@@ -178,15 +178,17 @@ Public Class Cl_PorComando
 
             Select Case UCase(sFTP_Protocolo)
                 Case "FTP"
-
+                    sErro += "Protocolo não suportado: " & sFTP_Protocolo
                 Case "SFTP"
                     ' No separator is added between directory and name, so FTP_RemoteDir_ENF needs
                     ' its own trailing slash.
                     Call RotinasComuns.SendFileToSFTP(sLocalFile, sFTP_Host, RotinasComuns.TransformaEmInteiro(sFTP_Porta), sUsername, sPass, sFTP_RemoteDirENF & sNomeFich, sErro)
 
                 Case Else
-
+                    sErro += "Protocolo não suportado: " & sFTP_Protocolo
             End Select
+        Else
+            sErro += "Falta o parâmetro FTP_Host"
         End If
 
     End Sub

@@ -441,12 +441,12 @@ Module RotinasComuns
     End Sub
 
     ''' <summary>
-    ''' Sends only when the protocol is "SFTP", in any case. "FTP" and any other value do nothing
-    ''' and leave sErro untouched. DesencriptaPass runs first, and it ends the application if it
+    ''' Sends only when the protocol is "SFTP", in any case. An empty host, "FTP" and any other value
+    ''' add their error to sErro. DesencriptaPass runs first, and it ends the application if it
     ''' fails.
     ''' </summary>
     Public Sub EnviaFTP_old(ByVal sFichFinal As String, ByVal sNomeFich As String, ByVal sControlo As String, ByVal sFTP_Host As String, ByVal sFTP_Protocolo As String, ByVal sFTP_Porta As String, ByVal sFTP_User As String, ByVal sFTP_Pass As String, ByVal sFTP_RemoteDirENF As String, ByRef sErro As String)
-        ' A Nothing or empty host compares as not greater than "", so nothing is sent.
+        ' A Nothing or empty host compares as not greater than "", so nothing is sent and sErro says why.
         If sFTP_Host > "" Then
             Dim sUser As String = sFTP_User
             Dim sUrl As String
@@ -455,11 +455,16 @@ Module RotinasComuns
 
             sUrl = sFTP_Host + ":" + sFTP_Porta + sFTP_RemoteDirENF + sNomeFich
             If UCase(sFTP_Protocolo) = "FTP" Then
+                sErro += "Protocolo não suportado: " & sFTP_Protocolo
             ElseIf UCase(sFTP_Protocolo) = "SFTP" Then
                 ' A non-numeric port becomes 0. The remote directory is joined directly to the
                 ' file name, so it must end with "/".
                 SendFileToSFTP(sFicheiro, sFTP_Host, TransformaEmInteiro(sFTP_Porta), sUser, sPass, sFTP_RemoteDirENF + sNomeFich, sErro)
+            Else
+                sErro += "Protocolo não suportado: " & sFTP_Protocolo
             End If
+        Else
+            sErro += "Falta o parâmetro FTP_Host"
         End If
     End Sub
 

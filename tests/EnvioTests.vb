@@ -64,12 +64,13 @@ Public Class EnvioTests
     End Sub
 
     <Fact>
-    Public Sub Protocolo_FTP_nao_envia_e_conta_como_enviado()
+    Public Sub Protocolo_FTP_nao_envia_e_regista_a_falha()
         Configurar("FTP", "edi")
         Call New Cl_PorComando().EnviarUmDocumento({Ambiente.Ini, "ENF", "2026", "A", "1"})
         Assert.True(File.Exists(Path.Combine(sLocal, "ENF_A_1_2026.txt")))
         Assert.False(File.Exists(sRemoto & "ENF_A_1_2026.txt"))
-        Assert.True(Registo(1)("Env"))
+        Assert.False(Registo(1)("Env"))
+        Assert.Equal("Erro: Envio por SFTP  Protocolo não suportado: FTP", Registo(1)("Env_Msg"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
