@@ -235,6 +235,7 @@ Public Class FrmConsultar
             .TableDescriptor.Columns("Data").Appearance.AnyRecordFieldCell.HorizontalAlignment = GridHorizontalAlignment.Left
             .TableDescriptor.Columns("Data").Appearance.AnyRecordFieldCell.VerticalAlignment = GridVerticalAlignment.Middle
             .TableDescriptor.Columns("Data").Appearance.AnyRecordFieldCell.ShowButtons = GridShowButtons.Show
+            .TableDescriptor.Columns("Data").ReadOnly = True
             ' ******************************************************************************************************************
             ' * Terceiro
             ' ******************************************************************************************************************
@@ -262,6 +263,7 @@ Public Class FrmConsultar
             ' This is a three-section format with an empty middle section. A zero total shows only
             ' spaces, so the cell looks blank.
             .TableDescriptor.Columns("Total Doc.").Appearance.AnyRecordFieldCell.Format = "### ### ##0.00;;  "
+            .TableDescriptor.Columns("Total Doc.").ReadOnly = True
             ' ******************************************************************************************************************
             ' * Total Liq.
             ' ******************************************************************************************************************
@@ -270,6 +272,7 @@ Public Class FrmConsultar
             .TableDescriptor.Columns("Total Líq.").Appearance.AnyRecordFieldCell.HorizontalAlignment = GridHorizontalAlignment.Right
             .TableDescriptor.Columns("Total Líq.").Appearance.AnyRecordFieldCell.VerticalAlignment = GridVerticalAlignment.Middle
             .TableDescriptor.Columns("Total Líq.").Appearance.AnyRecordFieldCell.Format = "### ### ##0.00;;  "
+            .TableDescriptor.Columns("Total Líq.").ReadOnly = True
             ' ******************************************************************************************************************
             ' * Enviar
             ' ******************************************************************************************************************

@@ -111,35 +111,36 @@ Module RotinasComuns
         sCss = sPercursoCss + "minimal-table.css"
         sAss = sPercursoCss + "Assinatura.png"
         Try
-            Dim tr As System.IO.StreamReader = New System.IO.StreamReader(sFicheiro, System.Text.Encoding.Default)
-            Do While True
-                sRet = tr.ReadLine()
-                If sRet Is Nothing Then
-                    ' o ficheiro chegou ao fim
-                    Exit Do ' Sair do ciclo
-                Else
-                    'Faz o que quiseres com a linha que chegou
-                    If sRet.Contains("<BODY>") Then
-                        ' The whole line holding <BODY> is replaced by the grid, and any other
-                        ' text on that line is dropped. The match is case-sensitive, so "<body>"
-                        ' in the template is copied through.
-                        sConteudo.Append(sGrelhaHTML)
-                    ElseIf sRet.Contains("@css@") Then
-                        sConteudo.Append(Replace(sRet, "@css@", sCss))
-                    ElseIf sRet.Contains("@Assinatura.png@") Then
-                        sConteudo.Append(Replace(sRet, "@Assinatura.png@", sAss))
-                    ElseIf sRet.Contains("<BODY>") Then
-                        'Nao faz nada para nao escrever header duplicado
+            Using tr As System.IO.StreamReader = New System.IO.StreamReader(sFicheiro, System.Text.Encoding.Default)
+                Do While True
+                    sRet = tr.ReadLine()
+                    If sRet Is Nothing Then
+                        ' o ficheiro chegou ao fim
+                        Exit Do ' Sair do ciclo
                     Else
-                        ' Lines are appended without line breaks, so the result is a single line
-                        ' of HTML.
-                        sConteudo.Append(sRet)
+                        'Faz o que quiseres com a linha que chegou
+                        If sRet.Contains("<BODY>") Then
+                            ' The whole line holding <BODY> is replaced by the grid, and any other
+                            ' text on that line is dropped. The match is case-sensitive, so "<body>"
+                            ' in the template is copied through.
+                            sConteudo.Append(sGrelhaHTML)
+                        ElseIf sRet.Contains("@css@") Then
+                            sConteudo.Append(Replace(sRet, "@css@", sCss))
+                        ElseIf sRet.Contains("@Assinatura.png@") Then
+                            sConteudo.Append(Replace(sRet, "@Assinatura.png@", sAss))
+                        ElseIf sRet.Contains("<BODY>") Then
+                            'Nao faz nada para nao escrever header duplicado
+                        Else
+                            ' Lines are appended without line breaks, so the result is a single line
+                            ' of HTML.
+                            sConteudo.Append(sRet)
+                        End If
                     End If
-                End If
-            Loop
-            'ASSIM SE FECHA QUALQUER COISA EM .NET , os pedacos de codigo fazem sempre Close() e Dispose(), nunca esquecer
-            tr.Close()
-            tr.Dispose()
+                Loop
+                'ASSIM SE FECHA QUALQUER COISA EM .NET , os pedacos de codigo fazem sempre Close() e Dispose(), nunca esquecer
+                tr.Close()
+                tr.Dispose()
+            End Using
         Catch ex As System.Exception
             System.Console.WriteLine(ex.Message)
         End Try
@@ -202,7 +203,6 @@ Module RotinasComuns
         sb_HTML.Append("</th>")
         sb_HTML.Append("</tr>")
 
-        sb_HTML.Append("<tr>")
         j = 0
 
         For Each dRow As DataRow In inDt.Rows
@@ -211,7 +211,7 @@ Module RotinasComuns
             ' j counts from 1, so it equals Rows.Count only on the final row, which is drawn bold.
             ' With a single row, that row is bold.
             If j = inDt.Rows.Count Then
-                sb_HTML.Append("<tr style=font-weight: bold>")
+                sb_HTML.Append("<tr style=font-weight:bold>")
             Else
                 sb_HTML.Append("<tr >")
             End If
