@@ -18,11 +18,11 @@ Public Class cl_DataBaseUpdate
         Dim sSql As String = String.Empty
         Dim oDs As DataTable
         Dim oAceDs As AcessoDados
-        Dim M As Integer
+        Dim iVersaoBD As Integer
         Dim bOk As Boolean
 
         sSql = "SELECT VersaoCatalogo FROM  isi_Sistema " & _
-                "WHERE  (Numero = " & 82 & ")"
+                "WHERE  (Numero = " & iNumeroAplicacao & ")"
 
         'Preenche dataset
         oAceDs = New AcessoDados
@@ -31,10 +31,10 @@ Public Class cl_DataBaseUpdate
         oAceDs = Nothing
 
         ' Rows(0) needs the isi_Sistema row 82 to exist; an empty result throws here.
-        M = TransformaEmInteiro(oDs.Rows(0)("VersaoCatalogo"))
+        iVersaoBD = TransformaEmInteiro(oDs.Rows(0)("VersaoCatalogo"))
 
         'Executa os update's conforme a versão da BD
-        Select Case M
+        Select Case iVersaoBD
 
             ' CriarTabelas already builds Forn_Autoriz and the ENF tables, so no compatibility
             ' step follows it.
@@ -116,7 +116,7 @@ Public Class cl_DataBaseUpdate
 
         sSql = "UPDATE  isi_Sistema " & _
                 "SET VersaoCatalogo =" & iVersao & " " & _
-                "WHERE  (Numero = " & 82 & ")"
+                "WHERE  (Numero = " & iNumeroAplicacao & ")"
 
         oAceDs.ConectionString = mySession.ConnectionString.ToString()
         bRes = oAceDs.ExecutaSql(sSql)
