@@ -140,22 +140,22 @@ Public Class FrmConfig
 
     Public Function EncriptaPass(ByVal inPass As String)
         Dim ds As New DataTable
-        Dim sqlconFornecedores As New SqlClient.SqlConnection(mySession.ConnectionString)
+        Dim sConexao As New SqlClient.SqlConnection(mySession.ConnectionString)
 
-        Dim sqlcomFornecedores As SqlClient.SqlCommand
-        Dim sqldaFornecedores As SqlClient.SqlDataAdapter
+        Dim sdaoComando As SqlClient.SqlCommand
+        Dim sdaoAdaptador As SqlClient.SqlDataAdapter
         Dim sSQL As String = String.Empty
         Try
             ' The database function U_EPass does the encryption, given sControlo as second
             ' argument; LerParametros decrypts with the same sControlo, so both sides must use one
             ' value.
-            sqlcomFornecedores = New SqlClient.SqlCommand("SELECT [dbo].[U_EPass] ( @inPass , @sControlo )", sqlconFornecedores)
-            sqlcomFornecedores.Parameters.AddWithValue("@inPass", inPass)
-            sqlcomFornecedores.Parameters.AddWithValue("@sControlo", sControlo)
-            sqlconFornecedores.Open()
-            sqldaFornecedores = New SqlClient.SqlDataAdapter(sqlcomFornecedores)
-            sqldaFornecedores.Fill(ds)
-            sqlconFornecedores.Close()
+            sdaoComando = New SqlClient.SqlCommand("SELECT [dbo].[U_EPass] ( @inPass , @sControlo )", sConexao)
+            sdaoComando.Parameters.AddWithValue("@inPass", inPass)
+            sdaoComando.Parameters.AddWithValue("@sControlo", sControlo)
+            sConexao.Open()
+            sdaoAdaptador = New SqlClient.SqlDataAdapter(sdaoComando)
+            sdaoAdaptador.Fill(ds)
+            sConexao.Close()
             ' The result is the first column of the first row, returned untyped.
             Return ds.Rows(0).Item(0)
 

@@ -76,12 +76,12 @@ Public Class FrmConsultar
     ' Fornecedores
     Private Sub Bt_Lista_For_Ini_Click(sender As Object, e As EventArgs) Handles Bt_Lista_For_Ini.Click
         Dim oLista As New Cl_Listas
-        Dim sSql As String = oLista.Fornecedores()
+        Dim sCodigo As String = oLista.Fornecedores()
 
         ' In Visual Basic a string comparison treats Nothing as empty. So both an empty result and
         ' Nothing from the list leave the box unchanged and only refocus it.
-        If sSql > "" Then
-            Me.Tb_For_Ini.Text = sSql.ToString
+        If sCodigo > "" Then
+            Me.Tb_For_Ini.Text = sCodigo.ToString
             ' Focus goes to the box before TAB so the next control follows the box. The list
             ' buttons are not tab stops.
             Me.Tb_For_Ini.Select()
@@ -95,10 +95,10 @@ Public Class FrmConsultar
 
     Private Sub Bt_Lista_For_Fim_Click(sender As Object, e As EventArgs) Handles Bt_Lista_For_Fim.Click
         Dim oLista As New Cl_Listas
-        Dim sSql As String = oLista.Fornecedores()
+        Dim sCodigo As String = oLista.Fornecedores()
 
-        If sSql > "" Then
-            Me.Tb_For_Fim.Text = sSql.ToString
+        If sCodigo > "" Then
+            Me.Tb_For_Fim.Text = sCodigo.ToString
             Me.Tb_For_Fim.Select()
             SendKeys.Send("{TAB}")
         Else

@@ -49,13 +49,13 @@ Public Class FrmDatasEntrega
     End Sub
 
     Private Sub Bt_Lista_For_Ini_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bt_Lista_For_Ini.Click
-        Dim L As New Cl_Listas
-        Dim R As String
-        R = L.Fornecedores
+        Dim oLista As New Cl_Listas
+        Dim sCodigo As String
+        sCodigo = oLista.Fornecedores
         ' VB string comparison treats Nothing as "", so this is False for both an empty and a
         ' Nothing result; the box keeps its value and only regains focus.
-        If R > "" Then
-            Me.Tb_For_Ini.Text = R.ToString
+        If sCodigo > "" Then
+            Me.Tb_For_Ini.Text = sCodigo.ToString
             Me.Tb_For_Ini.Select()
             ' The "..." buttons have TabStop False, so this TAB moves past the filled box to the
             ' next field, as if the user had typed the code.
@@ -63,49 +63,49 @@ Public Class FrmDatasEntrega
         Else
             Me.Tb_For_Ini.Select()
         End If
-        L = Nothing
+        oLista = Nothing
     End Sub
 
     Private Sub Bt_Lista_For_Fim_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bt_Lista_For_Fim.Click
-        Dim L As New Cl_Listas
-        Dim R As String
-        R = L.Fornecedores
-        If R > "" Then
-            Me.Tb_For_Fim.Text = R.ToString
+        Dim oLista As New Cl_Listas
+        Dim sCodigo As String
+        sCodigo = oLista.Fornecedores
+        If sCodigo > "" Then
+            Me.Tb_For_Fim.Text = sCodigo.ToString
             Me.Tb_For_Fim.Select()
             SendKeys.Send("{TAB}")
         Else
             Me.Tb_For_Fim.Select()
         End If
-        L = Nothing
+        oLista = Nothing
     End Sub
 
     Private Sub Bt_Lista_Art_Ini_Click(sender As Object, e As EventArgs) Handles Bt_Lista_Art_Ini.Click
-        Dim L As New Cl_Listas
-        Dim R As String
-        R = L.Artigos
-        If R > "" Then
-            Tb_Art_Ini.Text = R.ToString
+        Dim oLista As New Cl_Listas
+        Dim sCodigo As String
+        sCodigo = oLista.Artigos
+        If sCodigo > "" Then
+            Tb_Art_Ini.Text = sCodigo.ToString
             Tb_Art_Ini.Select()
             SendKeys.Send("{TAB}")
         Else
             Tb_Art_Ini.Select()
         End If
-        L = Nothing
+        oLista = Nothing
     End Sub
 
     Private Sub Bt_Lista_Art_Fin_Click(sender As Object, e As EventArgs) Handles Bt_Lista_Art_Fin.Click
-        Dim L As New Cl_Listas
-        Dim R As String
-        R = L.Artigos
-        If R > "" Then
-            Tb_Art_Fin.Text = R.ToString
+        Dim oLista As New Cl_Listas
+        Dim sCodigo As String
+        sCodigo = oLista.Artigos
+        If sCodigo > "" Then
+            Tb_Art_Fin.Text = sCodigo.ToString
             Tb_Art_Fin.Select()
             SendKeys.Send("{TAB}")
         Else
             Tb_Art_Fin.Select()
         End If
-        L = Nothing
+        oLista = Nothing
     End Sub
 
     Private Sub Tb_For_Ini_KeyUp(sender As Object, e As KeyEventArgs) Handles Tb_For_Ini.KeyUp

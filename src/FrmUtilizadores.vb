@@ -131,7 +131,7 @@ Public Class FrmUtilizadores
 
         Try
             Dim myRow As DataRow
-            Dim somethingWrong As Cl_Utilizadores
+            Dim oUtilizadores As Cl_Utilizadores
 
             If rsMode = RsTipo.NewRecord Then
                 myRow = dtUtil.NewRow
@@ -149,8 +149,8 @@ Public Class FrmUtilizadores
                 dtUtil.Rows(0)!Forn_Autoriz = Tb_Acessos.Text.ToString
             End If
 
-            somethingWrong = New Cl_Utilizadores
-            bGravou = somethingWrong.Escrever(dtUtil, Me.Tb_codigo.Text)
+            oUtilizadores = New Cl_Utilizadores
+            bGravou = oUtilizadores.Escrever(dtUtil, Me.Tb_codigo.Text)
 
         Catch ex As Exception
 
