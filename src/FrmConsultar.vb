@@ -155,9 +155,9 @@ Public Class FrmConsultar
 
             ' Edit must stay allowed for the Enviar tick column to work. Every other column is set
             ' read-only by name.
-            DirectCast(.TableDescriptor, Syncfusion.Grouping.TableDescriptor).AllowEdit = bPodeEditar
-            DirectCast(.TableDescriptor, Syncfusion.Grouping.TableDescriptor).AllowNew = bPodeAdicionar
-            DirectCast(.TableDescriptor, Syncfusion.Grouping.TableDescriptor).AllowRemove = bPodeApagar
+            .TableDescriptor.AllowEdit = bPodeEditar
+            .TableDescriptor.AllowNew = bPodeAdicionar
+            .TableDescriptor.AllowRemove = bPodeApagar
 
             .TopLevelGroupOptions.ShowCaption = False
             .BorderStyle = BorderStyle.None
@@ -176,7 +176,7 @@ Public Class FrmConsultar
             .TableOptions.AllowSelection = GridSelectionFlags.AlphaBlend Or GridSelectionFlags.Row
             .TableOptions.AllowSortColumns = True
 
-            DirectCast(.TableModel, Syncfusion.Windows.Forms.Grid.GridModel).Options.AlphaBlendSelectionColor = Color.BlueViolet
+            .TableModel.Options.AlphaBlendSelectionColor = Color.BlueViolet
             .TopLevelGroupOptions.ShowCaption = False
 
 
