@@ -12,7 +12,6 @@ Public Class Cl_Listas
         Dim oPesqRapida As New Cl_Utilizadores
         Dim oDs As New DataTable
         Dim sPesquisa As String = String.Empty
-        Dim sColuna As String = String.Empty
         Dim oLinha As Grouping.Record
         'Objectos
         Dim oLista As New Lista
@@ -62,7 +61,6 @@ Public Class Cl_Listas
         Dim cDados As New CL_Dados
         Dim oDs As New DataTable
         Dim sPesquisa As String = String.Empty
-        Dim sColuna As String = String.Empty
         Dim oLinha As Grouping.Record
         'Objectos
         Dim oLista As New Lista
@@ -103,7 +101,6 @@ Public Class Cl_Listas
         Dim cDados As New CL_Dados
         Dim oDs As New DataTable
         Dim sPesquisa As String = String.Empty
-        Dim sColuna As String = String.Empty
         Dim oLinha As Grouping.Record
         'Objectos
         Dim oLista As New Lista

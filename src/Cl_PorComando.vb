@@ -96,8 +96,6 @@ Public Class Cl_PorComando
         sFTP_Pass = RotinasComuns.TransformaEmString(oDs_Config.AsEnumerable()(0)("FTP_Pass"))
         sFTP_RemoteDirENF = RotinasComuns.TransformaEmString(oDs_Config.AsEnumerable()(0)("FTP_RemoteDir_ENF"))
 
-        Dim sGuidEnvio As String = sParametros(1) & "/" & sParametros(3) & "/" & sParametros(2) & "/" & sParametros(4)
-
         sErroFunc = ""
         sErroHeader = ""
         sErroTail = ""
@@ -168,13 +166,11 @@ Public Class Cl_PorComando
         Dim sLocalFile As String
         Dim sUsername As String
         Dim sPass As String
-        Dim sURI As String
 
         If sFTP_Host > "" Then
             sUsername = sFTP_User
             sPass = RotinasComuns.DesencriptaPass(sFTP_Pass, sControlo)
             sLocalFile = sFichFinal
-            sURI = sFTP_Host & ":" & sFTP_Porta & sFTP_RemoteDirENF & sNomeFich
 
             Select Case UCase(sFTP_Protocolo)
                 Case "FTP"

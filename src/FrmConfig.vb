@@ -144,7 +144,6 @@ Public Class FrmConfig
 
         Dim sdaoComando As SqlClient.SqlCommand
         Dim sdaoAdaptador As SqlClient.SqlDataAdapter
-        Dim sSQL As String = String.Empty
         Try
             ' The database function U_EPass does the encryption, given sControlo as second
             ' argument; LerParametros decrypts with the same sControlo, so both sides must use one

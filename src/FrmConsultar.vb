@@ -169,7 +169,6 @@ Public Class FrmConsultar
     ''' The table must contain every column named below, plus the added Controlo column.
     ''' </summary>
     Sub ActGrelhaCampos(ByVal mydt As DataTable)
-        Dim sColuna As String
         With Me.Grid
 
             .DataSource = mydt
@@ -196,10 +195,6 @@ Public Class FrmConsultar
                 Dim column As GridColumnDescriptor = enumerator.Current
                 column.AllowFilter = True
             End While
-
-            For Each Column As DataColumn In mydt.Columns
-                sColuna = Column.ColumnName
-            Next
 
             ' ******************************************************************************************************************
             ' * Tipo Doc.

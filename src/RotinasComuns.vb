@@ -257,8 +257,6 @@ Module RotinasComuns
         Dim sdaoComando As SqlCommand
         Dim sdaoAdaptador As SqlDataAdapter
 
-        Dim sPass As String = String.Empty
-
         Try
             ' The values are sent as parameters, so the stored password text is never spliced into
             ' the SQL.
@@ -449,11 +447,9 @@ Module RotinasComuns
         ' A Nothing or empty host compares as not greater than "", so nothing is sent and sErro says why.
         If sFTP_Host > "" Then
             Dim sUser As String = sFTP_User
-            Dim sUrl As String
             Dim sPass As String = DesencriptaPass(sFTP_Pass, sControlo)
             Dim sFicheiro As String = sFichFinal
 
-            sUrl = sFTP_Host + ":" + sFTP_Porta + sFTP_RemoteDirENF + sNomeFich
             If UCase(sFTP_Protocolo) = "FTP" Then
                 sErro += "Protocolo não suportado: " & sFTP_Protocolo
             ElseIf UCase(sFTP_Protocolo) = "SFTP" Then
