@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 3, the catalogue update: each stored version runs its steps, then version 3 is written when
+''' The catalogue update: each stored version runs its steps, then version 3 is written when
 ''' they all succeeded.
 ''' </summary>
 Public Class CatalogoTests

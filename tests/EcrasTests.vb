@@ -1,6 +1,6 @@
 ''' <summary>
-''' Job 6, the SFTP settings (FrmConfig); job 7, the purchase orders (FrmConsultar); job 8, the
-''' delivery dates' lists (FrmDatasEntrega).
+''' The SFTP settings (FrmConfig), the purchase orders (FrmConsultar) and the delivery dates' lists
+''' (FrmDatasEntrega).
 ''' </summary>
 Public Class EcrasTests
     Implements IDisposable

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 9: one document sent as the ERP calls the program, to the sshd of .ci/sshd, and the outcomes
+''' One document sent as the ERP calls the program, to the sshd of .ci/sshd, and the outcomes
 ''' that u_SP_EDIF_ENF_AposEnvio records.
 ''' </summary>
 Public Class EnvioTests

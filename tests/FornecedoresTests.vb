@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 5, suppliers: FrmFornecedores loads a range, ticks the rows the filter bar leaves and writes
+''' Suppliers: FrmFornecedores loads a range, ticks the rows the filter bar leaves and writes
 ''' isi_EDIF_Forn.
 ''' </summary>
 Public Class FornecedoresTests

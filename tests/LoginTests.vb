@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 1, the login, and job 2, the main window.
+''' The login and the main window.
 ''' </summary>
 Public Class LoginTests
     Implements IDisposable

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The conversions the send job uses on the port and the document key, and KillFic, which clears the
+''' The conversions sending uses on the port and the document key, and KillFic, which clears the
 ''' local file before it is written again.
 ''' </summary>
 Public Class RotinasTests

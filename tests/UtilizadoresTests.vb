@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 4, users: FrmUtilizadores reads a code when the field is left, saves, deletes and refuses.
+''' Users: FrmUtilizadores reads a code when the field is left, saves, deletes and refuses.
 ''' </summary>
 Public Class UtilizadoresTests
     Implements IDisposable
